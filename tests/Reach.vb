@@ -23,6 +23,19 @@ Public Module Reach
         End Try
     End Function
 
+    ''' <summary>The monitor, started with its default settings.</summary>
+    Public Function StartMonitor() As FileExplorer.Form1
+        FileExplorer.My.MySettings.Default.Reset()
+        Dim form As New FileExplorer.Form1()
+        form.Show()
+        Return form
+    End Function
+
+    ''' <summary>A click on a check box or radio button, which toggles it and raises Click.</summary>
+    Public Sub Tick(ByVal box As ButtonBase)
+        Run(box, "OnClick", EventArgs.Empty)
+    End Sub
+
     ''' <summary>A new empty folder named name inside a new temporary folder.</summary>
     Public Function NewFolder(ByVal name As String) As String
         Dim folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName(), name)
