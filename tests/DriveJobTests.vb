@@ -122,17 +122,28 @@ Public Class DriveJobTests
     End Sub
 
     <Fact>
-    Public Sub New_hidden_file_is_announced_and_brings_the_window_on_top()
-        Dim drive As String = NewFolder("stick") & "/"
-        File.WriteAllText(drive & ".new.txt", "")
-        Dim form As FileExplorer.Form1 = MonitorOn(drive)
+    Public Sub New_hidden_file_is_announced_brings_the_window_on_top_and_stays_new()
+        ' A folder named "E:\" in a new current folder stands in for the drive root.
+        Dim drive As String = "E:\"
+        Directory.SetCurrentDirectory(NewFolder("work"))
+        Directory.CreateDirectory(drive & "/.old")
+        Dim form As FileExplorer.Form1 = StartMonitor()
+        form.ComboBox1.Items.Add(drive & "  STICK")
+        form.ComboBox1.SelectedIndex = 0
         Tick(form.onTopCheckBox)
         ' The warning sound has played within these 30 seconds.
         SetField(form, "played", True)
-        Run(form, "watcher_Created", form.watcher, New FileSystemEventArgs(WatcherChangeTypes.Changed, drive, ".new.txt"))
-        Assert.StartsWith("File "".new.txt"" added to drive """ & drive & """ (", form.Label4.Text)
+        Directory.CreateDirectory(drive & "/.new")
+        Run(form, "watcher_Created", form.watcher, New FileSystemEventArgs(WatcherChangeTypes.Changed, drive & "/", ".new"))
+        Assert.StartsWith("File "".new"" added to drive """ & drive & """ (", form.Label4.Text)
         Assert.True(form.TopMost And form.onTopCheckBox.Checked)
         Assert.True(FileExplorer.My.MySettings.Default.alwaysOnTop)
+
+        ' Each Timer1 tick lists the drives again and re-selects the same one.
+        form.ComboBox1.Items.Clear()
+        form.ComboBox1.Items.Add(drive & "  STICK")
+        form.ComboBox1.SelectedIndex = 0
+        Assert.Equal(New Object() {"/.new (Folder)*", "/.old (Folder)"}, form.ListBox1.Items.Cast(Of Object)())
         form.Close()
     End Sub
 

@@ -826,13 +826,14 @@ Public Class Form1
                         ' list.
                         If entry.Equals("") = False _
                             And entry.StartsWith("Autorun.inf", StringComparison.CurrentCultureIgnoreCase) = False Then
-                            ' recentFile is "Blank" only on the first scan after a drive is
-                            ' selected. Every hidden name found then goes into the "*"-delimited
-                            ' residentFiles baseline.
-                            If recentFile = "Blank" Then                        'Only add files not
+                            ' recentFile is "Blank" from the selection of a new drive until a new
+                            ' hidden file is reported. Every hidden name found then goes once into
+                            ' the "*"-delimited residentFiles baseline.
+                            If recentFile = "Blank" _
+                                And residentFiles.Contains("*" & entry & "*") = False Then 'Only add files not
                                 residentFiles &= entry & "*"                    '  reported before.
                             End If
-                            If residentFiles.ToString.Contains(entry) = False Then
+                            If residentFiles.ToString.Contains("*" & entry & "*") = False Then
                                 ' Names missing from the baseline get a trailing "*" to mark them
                                 ' as new. For example, "c.txt" becomes "c.txt*". Delete, Unhide,
                                 ' Edit and WriteLog strip the "*" again.
@@ -942,6 +943,7 @@ Public Class Form1
             Exit Sub
         Else
             Dim currentDrive As String = ComboBox1.SelectedItem     'ComboBox1 is visual drive listing.
+            Dim lastDir As String = rootDir                         'Drive scanned before this selection.
             ' Items look like "E:\  LABEL", and the first 3 characters are the drive root.
             rootDir = Mid(currentDrive, 1, 3)
 
@@ -962,9 +964,12 @@ Public Class Form1
                 Label1.Text = ""
             Else
                 ' Resetting these makes the next CheckHidden record a fresh resident-file baseline
-                ' for the new drive.
-                residentFiles = "*"                             'Reset to default (occurs rarely).
-                recentFile = "Blank"
+                ' for a newly selected drive. Timer1 re-selecting the same drive keeps the baseline,
+                ' so new hidden files keep their marker.
+                If Not rootDir.Equals(lastDir) Then
+                    residentFiles = "*"                         'Reset to default (occurs rarely).
+                    recentFile = "Blank"
+                End If
                 If rootDir.Equals("") = False Then
                     CheckHidden(rootDir)
                 End If
@@ -1241,7 +1246,11 @@ Public Class Form1
         '--------------------------------------------------------------------------------
 
         Dim myFile As System.IO.DirectoryInfo = My.Computer.FileSystem.GetDirectoryInfo(e.FullPath)
-        attributeReader = myFile.Attributes
+        Try
+            attributeReader = myFile.Attributes
+        Catch myError As System.IO.IOException
+            Exit Sub                        'Already gone, such as a temporary file.
+        End Try
 
         'Filter out file changes not relevant.
         '-----------------------------------------------------------------------------------------
@@ -1254,7 +1263,7 @@ Public Class Form1
             ' A change to a visible entry only updates the count. Alerts are raised for hidden
             ' entries only.
             If (attributeReader And System.IO.FileAttributes.Hidden) <= 0 Then
-                allFiles += 1               'Count the new visible file.
+                allFiles = System.IO.Directory.GetFileSystemEntries(rootDir).Length    'Count the drive again.
                 cMenu7 = allFiles
             Else
                 recentFile = e.Name       'Change file variable in Label4.
