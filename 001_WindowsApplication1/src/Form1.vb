@@ -71,6 +71,7 @@ Public Class Form1
 
         Dim access As FileAccess = FileAccess.ReadWrite
         '---Check for removable drives and get the last one.
+        j = 0                                   '---Count again on every Install click.
 
         For Each drv As DriveInfo In DriveInfo.GetDrives()
             If (drv.DriveType = DriveType.Removable And drv.IsReady) And access Then
