@@ -205,9 +205,6 @@ Public Class Form1
                     ' The flags are distinct bits, so + gives the same value as Or.
                     File.SetAttributes(drvx & "Start_HFV.adm", FileAttributes.System + FileAttributes.Hidden)
 
-                    Dim WshShell As New WshShellClass
-                    Dim MyShortcut As WshShortcut
-                    MyShortcut = WshShell.CreateShortcut(drvx & "Start_HFV.lnk")
                     ' The quoted path becomes the script's argument and is run as "\" &
                     ' LCase(path); the quick-check shortcut passes "manual" instead.
                     createShortcut(drvx & "Start_HFV.lnk", "%windir%\System32\wscript.exe", "%windir%\System32\Shell32.dll,171", "", "Starts Hidden Files Viewer.", "//E:vbscript " & "Start_HFV.adm ""HFViewer\ShowHidden.exe""")
@@ -265,14 +262,8 @@ Public Class Form1
     ''' Never overwrites an existing shortcut, and every error is swallowed, so a failed shortcut
     ''' leaves no trace.
     ''' </summary>
-    Private Sub createShortcut(ByVal value As String, ByVal value1 As String, ByVal value2 As String, ByVal value3 As String, ByVal value4 As String, ByVal value5 As String)
+    Private Sub createShortcut(ByVal lnkName As String, ByVal targetPath As String, ByVal iconLoc As String, ByVal workingDir As String, ByVal desc As String, ByVal arguments As String)
         Dim wsh As New WshShellClass()
-        Dim lnkName As String = value
-        Dim targetPath As String = value1
-        Dim iconLoc As String = value2
-        Dim workingDir As String = value3
-        Dim desc As String = value4
-        Dim arguments As String = value5
         Try
             If Not File.Exists(lnkName) Then
                 Dim myShortcut As WshShortcut
@@ -288,12 +279,12 @@ Public Class Form1
         End Try
     End Sub
 
-    Private Sub DeleteFile(ByVal value As String)
+    Private Sub DeleteFile(ByVal fileName As String)
         '---Delete the read-only & Archive attriutes Start_HFV.adm
-        If File.Exists(value) Then
+        If File.Exists(fileName) Then
             ' File.Delete throws on a read-only file, so attributes are cleared first.
-            File.SetAttributes(value, FileAttributes.Normal)
-            File.Delete(value)
+            File.SetAttributes(fileName, FileAttributes.Normal)
+            File.Delete(fileName)
         End If
     End Sub
 
@@ -301,10 +292,10 @@ Public Class Form1
     ''' Looks up a CD-ROM root such as "H:\" and returns the matching disk root such as "N:\", or
     ''' "$BLANK$" when the key is absent.
     ''' </summary>
-    Private Function GetUSB(ByVal value As String) As String         '--From Setup.exe
+    Private Function GetUSB(ByVal cdRoot As String) As String         '--From Setup.exe
         Dim driveDetected As String = "$BLANK$"
         For Each KVP As KeyValuePair(Of String, String) In usbDict
-            If value.Equals(KVP.Key) Then
+            If cdRoot.Equals(KVP.Key) Then
                 driveDetected = KVP.Value
                 Exit For
             End If
@@ -329,10 +320,10 @@ Public Class Form1
             '   For Setup, we don't even need the caption anymore.
             '   I'm keeping it for general purpose use, this routine has 2 extra outputs.
 
-            Dim searchstring As New ManagementObjectSearcher("SELECT Caption,DeviceID,Service From Win32_PNPEntity WHERE  DeviceID LIKE 'USBSTOR\\%' AND (Service = 'cdrom' OR Service = 'disk')")
-            Dim devices As ManagementObject
-            For Each devices In searchstring.Get                  'Get any removable "CD-ROM" or "Disk Drive".
-                strDev = devices.Item("DeviceID")                       'Get the full string for device only.
+            Dim pnpSearch As New ManagementObjectSearcher("SELECT Caption,DeviceID,Service From Win32_PNPEntity WHERE  DeviceID LIKE 'USBSTOR\\%' AND (Service = 'cdrom' OR Service = 'disk')")
+            Dim device As ManagementObject
+            For Each device In pnpSearch.Get                  'Get any removable "CD-ROM" or "Disk Drive".
+                strDev = device.Item("DeviceID")                       'Get the full string for device only.
                 ' Everything from the last "&" on is dropped, so the key after "&VEN_" still holds
                 ' the product part, e.g. "...&VEN_ABC&PROD_XYZ&REV_1" gives "ABC&PROD_XYZ".
                 Dim busID As Integer = strDev.LastIndexOf("&")          'Cut off the junk for Vendor Line.
@@ -341,7 +332,7 @@ Public Class Form1
                 ' A device ID without "&VEN_" throws here and ends in the catch, leaving usbDict
                 ' empty.
                 strVen = s(1)
-                strDesc = devices.Item("Caption")
+                strDesc = device.Item("Caption")
                 If usbDict.ContainsKey(strVen) = False Then
                     usbDict.Add(strVen, strDev)
                 Else
@@ -383,7 +374,6 @@ Public Class Form1
                 End If
                 '----------
 
-                Dim driveMatch As String = s(1)
                 Dim diskSearch As New ManagementObjectSearcher("SELECT * From Win32_DiskDrive WHERE  PNPDeviceID = '" & strIDr.Replace("'", "\'") & "'")
                 For Each objDrive As ManagementObject In diskSearch.Get          'Get the removable Disk Drive.
                     For Each objPar As ManagementObject In objDrive.GetRelated("Win32_DiskPartition")
