@@ -2258,11 +2258,11 @@ Public Class Form1
     End Function
 
     ''' <summary>
-    ''' Runs cmd.exe or taskkill.exe from windir without a window. For taskkill, value0 is the image
-    ''' name and value1 is ignored. Otherwise value0 is the working directory that a relative
-    ''' command in value1 runs in.
+    ''' Runs cmd.exe or taskkill.exe from windir without a window. For taskkill, target is the image
+    ''' name and cmdArguments is ignored. Otherwise target is the working directory that a relative
+    ''' command in cmdArguments runs in.
     ''' </summary>
-    Private Sub WinCommand(ByVal value0 As String, ByVal value1 As String, ByVal value2 As String)
+    Private Sub WinCommand(ByVal target As String, ByVal cmdArguments As String, ByVal program As String)
 
         'Run a Windows command (cmd.exe or taskkill.exe) without a window.
         '----------------------------------------------------------------------------------------------
@@ -2270,34 +2270,33 @@ Public Class Form1
         Dim myProcess As New System.Diagnostics.Process()
         Dim argument As String = String.Empty
         Dim directory As String = String.Empty
-        Dim cmdLine As String = value2
-        If value2.EndsWith("taskkill.exe") Then
+        If program.EndsWith("taskkill.exe") Then
             ' taskkill /f ends every process with that image name.
-            browser = value0                'value0 is the base browser: explorer, Firefox, Chrome.
+            browser = target                'target is the base browser: explorer, Firefox, Chrome.
             argument = "/f /im " & browser
             directory = strWindir & "\system32"
         Else
-            argument = value1
-            directory = value0              'value0 is the target drive, e.g. "E:\".
+            argument = cmdArguments
+            directory = target              'target is the drive, e.g. "E:\".
         End If
 
         Try
-            Dim windows As New System.Diagnostics.ProcessStartInfo(strWindir & cmdLine)
-            windows.Arguments = argument
-            windows.CreateNoWindow = True
-            windows.UseShellExecute = False
-            windows.WorkingDirectory = directory
-            windows.RedirectStandardOutput = True
-            windows.RedirectStandardError = True
-            myProcess.StartInfo = windows
+            Dim startInfo As New System.Diagnostics.ProcessStartInfo(strWindir & program)
+            startInfo.Arguments = argument
+            startInfo.CreateNoWindow = True
+            startInfo.UseShellExecute = False
+            startInfo.WorkingDirectory = directory
+            startInfo.RedirectStandardOutput = True
+            startInfo.RedirectStandardError = True
+            myProcess.StartInfo = startInfo
             myProcess.Start()               'Run Taskkill /f /im "iexplore.exe"
             ' Standard error is read to the end before WaitForExit, so a full redirected pipe
             ' cannot stall the wait. The wait is capped at 3 seconds.
-            Dim myError As System.IO.StreamReader = myProcess.StandardError
-            Dim myErrorString As String = myError.ReadToEnd
+            Dim errorReader As System.IO.StreamReader = myProcess.StandardError
+            Dim myErrorString As String = errorReader.ReadToEnd
 
             myProcess.WaitForExit(3000)         '3-second timeout.
-            If value2.EndsWith("taskkill.exe") Then
+            If program.EndsWith("taskkill.exe") Then
                 Label4.Text = ""
                 ' The error output names the image only when taskkill found no such process.
                 If myErrorString.Contains(browser) Then
