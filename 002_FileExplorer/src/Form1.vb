@@ -502,10 +502,10 @@ Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Adds the &amp;Dates menu item once, when DateCalc.exe (U3 mode) or value &amp;
+    ''' Adds the &amp;Dates menu item once, when DateCalc.exe (U3 mode) or driveRoot &amp;
     ''' "Start_Dates.lnk" exists. useFile is set for Dates_Click even when the item is not added.
     ''' </summary>
-    Private Sub CheckPath(ByVal value As String)
+    Private Sub CheckPath(ByVal driveRoot As String)
 
         'Add Start_Dates menu item if present and not already there.
         '-----------------------------------------------------------------------------
@@ -514,8 +514,8 @@ Public Class Form1
         If Me.Text.Equals("Hidden Files Monitor (U3)") Then
             d = appPath & "Calculate\DateCalc.exe"
         Else
-            d = value & "Start_Dates.lnk"
-            useFile = value & "Start_Dates.lnk"
+            d = driveRoot & "Start_Dates.lnk"
+            useFile = driveRoot & "Start_Dates.lnk"
         End If
         If System.IO.File.Exists(d) = True AndAlso datesAdd = False Then
             Me.MenuStrip1.Items.Add("&Dates", Nothing, AddressOf Me.Dates_Click)
@@ -698,11 +698,11 @@ Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Rebuilds ListBox1 from the top-level entries of value, which must end in ":\". It renames an
-    ''' Autorun.inf file that does not launch ShowHidden.exe to VIRUS.txt, points the watcher at the
-    ''' drive, and keeps the write-protection folder hidden.
+    ''' Rebuilds ListBox1 from the top-level entries of driveName, which must end in ":\". It renames
+    ''' an Autorun.inf file that does not launch ShowHidden.exe to VIRUS.txt, points the watcher at
+    ''' the drive, and keeps the write-protection folder hidden.
     ''' </summary>
-    Public Sub CheckHidden(ByVal value As String)
+    Public Sub CheckHidden(ByVal driveName As String)
 
         'This method provides the engine for filtering files in the selected removable disk.
         '------------------------------------------------------------------------------------
@@ -713,12 +713,11 @@ Public Class Form1
             Exit Sub
         End If
 
-        If value.EndsWith(":\") = False Then
-            Label4.Text = "Error: invalid path detected " & value
+        If driveName.EndsWith(":\") = False Then
+            Label4.Text = "Error: invalid path detected " & driveName
             Beep()
         Else
             ListBox1.Items.Clear()              'Clear previous list when another drive selected.
-            Dim driveName As String = value
             allFiles = 0                        'Restart file totals before each new count.
             ' checkLine is reset to 1 for every scan. It becomes 1000 below when the protection
             ' folder exists.
@@ -1678,7 +1677,7 @@ Public Class Form1
     ''' this removal is not reported as a new change. The watcher is always re-enabled on exit, even
     ''' if the caller had turned it off before calling.
     ''' </summary>
-    Private Sub DeleteFile(ByVal value As String)
+    Private Sub DeleteFile(ByVal fullPath As String)
 
         'Deleting readonly files will fail, so check and remove attributes first.
         'This is true for both files & folders as subsequent Folder.Delete commands
@@ -1686,11 +1685,11 @@ Public Class Form1
         '------------------------------------------------------------------------------
         Try
             watcher.EnableRaisingEvents = False                         'Disable watcher as we don't
-            If System.IO.File.Exists(value) Then                        '  need to know user action
-                System.IO.File.SetAttributes(value, System.IO.FileAttributes.Normal) '  again!
-                System.IO.File.Delete(value)
-            ElseIf System.IO.Directory.Exists(value) Then
-                Dim directoryList As String() = System.IO.Directory.GetDirectories(value)
+            If System.IO.File.Exists(fullPath) Then                     '  need to know user action
+                System.IO.File.SetAttributes(fullPath, System.IO.FileAttributes.Normal) '  again!
+                System.IO.File.Delete(fullPath)
+            ElseIf System.IO.Directory.Exists(fullPath) Then
+                Dim directoryList As String() = System.IO.Directory.GetDirectories(fullPath)
                 Dim cFolder As String
                 Dim myFolder As String
                 Dim myPath() As String
@@ -1706,10 +1705,10 @@ Public Class Form1
                     'Folders with reserved device names (e.g. CON) must be removed with RD first.
                     '------------------------------------------------------------------------------------
                     If Not cFolder.Equals("") Then
-                        ' This assumes value is a folder directly under a drive root. With value
-                        ' "E:\Autorun.inf" and entry "E:\Autorun.inf\CON", cmd runs "RD .\CON\" in
-                        ' "E:\Autorun.inf\".
-                        currentPath = Split(value, "\", -1, CompareMethod.Binary)
+                        ' This assumes fullPath is a folder directly under a drive root. With
+                        ' fullPath "E:\Autorun.inf" and entry "E:\Autorun.inf\CON", cmd runs
+                        ' "RD .\CON\" in "E:\Autorun.inf\".
+                        currentPath = Split(fullPath, "\", -1, CompareMethod.Binary)
                         myFolder = currentPath(0) & "\"
                         myPath = Split(entry, "\", -1, CompareMethod.Binary)
                         newPath = myFolder & currentPath(1).Trim
@@ -1719,8 +1718,8 @@ Public Class Form1
                 Next
                 ' Clearing the folder's own ReadOnly, Hidden and System bits lets the recursive
                 ' Directory.Delete proceed.
-                System.IO.File.SetAttributes(value, System.IO.FileAttributes.Normal)
-                System.IO.Directory.Delete(value, True)
+                System.IO.File.SetAttributes(fullPath, System.IO.FileAttributes.Normal)
+                System.IO.Directory.Delete(fullPath, True)
             End If
         Catch myError As Exception
             Label1.Text = "Subdirectory delete - Error 1082"
@@ -1875,13 +1874,13 @@ Public Class Form1
     ''' Looks up a U3 CD-ROM root such as "F:\" and returns the host USB root, or "$BLANK$" when
     ''' setU3Devices found no pairing for it.
     ''' </summary>
-    Private Function GetUSB(ByVal value As String) As String
+    Private Function GetUSB(ByVal cdRoot As String) As String
         'Return the USB drive hosting the virtual U3 drive containing ShowHidden.exe 
         '-------------------------------------------------------------------------------
         GetUSB = "$BLANK$"
-        For Each key As KeyValuePair(Of String, String) In usbDict
-            If value.Equals(key.Key) Then
-                Return key.Value
+        For Each pair As KeyValuePair(Of String, String) In usbDict
+            If cdRoot.Equals(pair.Key) Then
+                Return pair.Value
             End If
         Next
 
@@ -2062,19 +2061,19 @@ Public Class Form1
     End Function
 
     ''' <summary>
-    ''' Writes VirusLog.txt to the root of value, listing the non-application hidden entries, and
-    ''' shows a message box. If there are none, it deletes any old log. value must match the start
-    ''' of a ComboBox1 item such as "E:\"; otherwise nothing happens.
+    ''' Writes VirusLog.txt to the root of driveRoot, listing the non-application hidden entries,
+    ''' and shows a message box. If there are none, it deletes any old log. driveRoot must match the
+    ''' start of a ComboBox1 item such as "E:\"; otherwise nothing happens.
     ''' </summary>
-    Private Sub WriteLog(ByVal value As String)
+    Private Sub WriteLog(ByVal driveRoot As String)
 
         Dim appVer As String = My.Application.Info.Version.ToString
-        Dim pathVar As Integer = ComboBox1.FindString(value)
+        Dim pathVar As Integer = ComboBox1.FindString(driveRoot)
         If pathVar = -1 Then
         Else
             If Not ComboBox1.SelectedIndex = pathVar Then
                 ' Changing the selection raises SelectedIndexChanged, which rescans that drive, so
-                ' ListBox1 reflects value before it is read.
+                ' ListBox1 reflects driveRoot before it is read.
                 ComboBox1.SelectedIndex = pathVar       'Returns correct value if array sort.
             End If
             If ListBox1.Items.Count > 0 Then
@@ -2089,7 +2088,7 @@ Public Class Form1
                 firstLine(1) = "this device is re-used (See Help for further details)."
                 firstLine(2) = "-------------------------------------------------------------------------------"
                 firstLine(3) = ""
-                If System.IO.Directory.Exists(value & "Autorun.inf") Then
+                If System.IO.Directory.Exists(driveRoot & "Autorun.inf") Then
                     firstLine(4) = ""
                 Else
                     firstLine(4) = "Autorun.inf (?)"
@@ -2116,14 +2115,14 @@ Public Class Form1
                     firstLine(myFile + 2) = "USB Volume Label is '" & myLabel & "'. This log file has been automatically created on"
                     firstLine(myFile + 3) = DateTime.Now.ToLongDateString & " @ " & DateAndTime.Now.ToShortTimeString & " by " & "Hidden Files Monitor (Version " & appVer & ")."
                     firstLine(myFile + 4) = "Computer: " & My.Computer.Name & vbTab & "[Key: " & myCDKey & "]"
-                    System.IO.File.WriteAllLines(value & "VirusLog.txt", firstLine)
+                    System.IO.File.WriteAllLines(driveRoot & "VirusLog.txt", firstLine)
                     MessageBox.Show("There are hidden files (" & myFile - 5 & ") on this device." & vbCrLf & "See file ""VirusLog.txt"" for details.", _
-                            "Hidden Files Monitor  (Drive " & value & ")", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                            "Hidden Files Monitor  (Drive " & driveRoot & ")", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Else
-                    DeleteFile(value & "VirusLog.txt")
+                    DeleteFile(driveRoot & "VirusLog.txt")
                 End If
             Else
-                DeleteFile(value & "VirusLog.txt")
+                DeleteFile(driveRoot & "VirusLog.txt")
             End If
         End If
 
