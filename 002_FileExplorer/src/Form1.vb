@@ -2068,13 +2068,13 @@ Public Class Form1
     Private Sub WriteLog(ByVal driveRoot As String)
 
         Dim appVer As String = My.Application.Info.Version.ToString
-        Dim pathVar As Integer = ComboBox1.FindString(driveRoot)
-        If pathVar = -1 Then
+        Dim driveIndex As Integer = ComboBox1.FindString(driveRoot)
+        If driveIndex = -1 Then
         Else
-            If Not ComboBox1.SelectedIndex = pathVar Then
+            If Not ComboBox1.SelectedIndex = driveIndex Then
                 ' Changing the selection raises SelectedIndexChanged, which rescans that drive, so
                 ' ListBox1 reflects driveRoot before it is read.
-                ComboBox1.SelectedIndex = pathVar       'Returns correct value if array sort.
+                ComboBox1.SelectedIndex = driveIndex       'Returns correct value if array sort.
             End If
             If ListBox1.Items.Count > 0 Then
                 ' Items look like "E:\  LABEL", so the text from position 6 is the volume label,
@@ -2082,41 +2082,41 @@ Public Class Form1
                 Dim myLabel As String = Mid(ComboBox1.SelectedItem, 6)
                 If myLabel.Equals("") Then myLabel = "<BLANK>"
                 ' Indices 0 to 4 hold the header, so the first entry goes at index 5.
-                Dim myFile As Integer = 5
-                Dim firstLine(5) As String
-                firstLine(0) = "The following HIDDEN files/folders may be infected and should be deleted before"
-                firstLine(1) = "this device is re-used (See Help for further details)."
-                firstLine(2) = "-------------------------------------------------------------------------------"
-                firstLine(3) = ""
+                Dim nextLine As Integer = 5
+                Dim logLines(5) As String
+                logLines(0) = "The following HIDDEN files/folders may be infected and should be deleted before"
+                logLines(1) = "this device is re-used (See Help for further details)."
+                logLines(2) = "-------------------------------------------------------------------------------"
+                logLines(3) = ""
                 If System.IO.Directory.Exists(driveRoot & "Autorun.inf") Then
-                    firstLine(4) = ""
+                    logLines(4) = ""
                 Else
-                    firstLine(4) = "Autorun.inf (?)"
+                    logLines(4) = "Autorun.inf (?)"
                 End If
                 For Each myEntry As String In ListBox1.Items
                     myEntry = Replace(myEntry, "*", "", 1, -1, CompareMethod.Binary)
                     If Not myEntry.Equals("Start_HFV.adm") And Not myEntry.Equals("Settings.ini") And _
                         Not myEntry.Equals("Dates.inf") And Not myEntry.Equals("Start_Dates.adm") Then
-                        firstLine(myFile) = myEntry
-                        myFile += 1
-                        ' The array always keeps five free slots past myFile for the footer. With
-                        ' one entry, myFile becomes 6, the array grows to index 10, and the footer
+                        logLines(nextLine) = myEntry
+                        nextLine += 1
+                        ' The array always keeps five free slots past nextLine for the footer. With
+                        ' one entry, nextLine becomes 6, the array grows to index 10, and the footer
                         ' fills 6 to 10.
-                        ReDim Preserve firstLine(myFile + 4)
+                        ReDim Preserve logLines(nextLine + 4)
                     End If
                 Next
 
                 'Add a log of files to the logfile.
                 '-----------------------------------------------------------------------------
-                If myFile > 5 Then
-                    ' myFile > 5 means at least one entry was logged, and myFile - 5 is how many.
-                    firstLine(myFile) = ""
-                    firstLine(myFile + 1) = "-------------------------------------------------------------------------------"
-                    firstLine(myFile + 2) = "USB Volume Label is '" & myLabel & "'. This log file has been automatically created on"
-                    firstLine(myFile + 3) = DateTime.Now.ToLongDateString & " @ " & DateAndTime.Now.ToShortTimeString & " by " & "Hidden Files Monitor (Version " & appVer & ")."
-                    firstLine(myFile + 4) = "Computer: " & My.Computer.Name & vbTab & "[Key: " & myCDKey & "]"
-                    System.IO.File.WriteAllLines(driveRoot & "VirusLog.txt", firstLine)
-                    MessageBox.Show("There are hidden files (" & myFile - 5 & ") on this device." & vbCrLf & "See file ""VirusLog.txt"" for details.", _
+                If nextLine > 5 Then
+                    ' nextLine > 5 means at least one entry was logged, and nextLine - 5 is how many.
+                    logLines(nextLine) = ""
+                    logLines(nextLine + 1) = "-------------------------------------------------------------------------------"
+                    logLines(nextLine + 2) = "USB Volume Label is '" & myLabel & "'. This log file has been automatically created on"
+                    logLines(nextLine + 3) = DateTime.Now.ToLongDateString & " @ " & DateAndTime.Now.ToShortTimeString & " by " & "Hidden Files Monitor (Version " & appVer & ")."
+                    logLines(nextLine + 4) = "Computer: " & My.Computer.Name & vbTab & "[Key: " & myCDKey & "]"
+                    System.IO.File.WriteAllLines(driveRoot & "VirusLog.txt", logLines)
+                    MessageBox.Show("There are hidden files (" & nextLine - 5 & ") on this device." & vbCrLf & "See file ""VirusLog.txt"" for details.", _
                             "Hidden Files Monitor  (Drive " & driveRoot & ")", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Else
                     DeleteFile(driveRoot & "VirusLog.txt")
