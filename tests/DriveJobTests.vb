@@ -134,7 +134,7 @@ Public Class DriveJobTests
         ' The warning sound has played within these 30 seconds.
         SetField(form, "played", True)
         Directory.CreateDirectory(drive & "/.new")
-        Run(form, "watcher_Created", form.watcher, New FileSystemEventArgs(WatcherChangeTypes.Changed, drive & "/", ".new"))
+        Run(form, "watcher_Changed", form.watcher, New FileSystemEventArgs(WatcherChangeTypes.Changed, drive & "/", ".new"))
         Assert.StartsWith("File "".new"" added to drive """ & drive & """ (", form.Label4.Text)
         Assert.True(form.TopMost And form.onTopCheckBox.Checked)
         Assert.True(FileExplorer.My.MySettings.Default.alwaysOnTop)

@@ -797,13 +797,13 @@ Public Class Form1
                             System.IO.FileAttributes.Hidden Or System.IO.FileAttributes.Archive)
                             If CheckBox1.Checked Then
                                 ' Setting Text raises TextChanged, which runs
-                                ' CheckBox1_CheckedChanged at once and rewrites Autorun.inf. The
+                                ' CheckBox1_Click at once and rewrites Autorun.inf. The
                                 ' handler is then removed, so the temporary box has no further
                                 ' effect.
                                 Dim myCheckBox As New CheckBox
-                                AddHandler myCheckBox.TextChanged, AddressOf CheckBox1_CheckedChanged
+                                AddHandler myCheckBox.TextChanged, AddressOf CheckBox1_Click
                                 myCheckBox.Text = "Virus"       'No function except to trigger form to modify 
-                                RemoveHandler myCheckBox.TextChanged, AddressOf CheckBox1_CheckedChanged '  batch file.
+                                RemoveHandler myCheckBox.TextChanged, AddressOf CheckBox1_Click '  batch file.
                             End If
                             watcher.EnableRaisingEvents = True
 
@@ -930,7 +930,7 @@ Public Class Form1
 
     End Sub
 
-    Private Sub ComboBox1_SelectionChangeCommitted(ByVal sender As System.Object, _
+    Private Sub ComboBox1_SelectedIndexChanged(ByVal sender As System.Object, _
     ByVal e As System.EventArgs) Handles ComboBox1.SelectedIndexChanged
 
         '======================================================================================
@@ -982,7 +982,7 @@ Public Class Form1
     ''' Unchecking leaves the file deleted. If an Autorun.inf folder exists, WriteAllLines throws
     ''' and the box is disabled.
     ''' </summary>
-    Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+    Private Sub CheckBox1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
     Handles CheckBox1.Click
 
         '============================================================================
@@ -1237,7 +1237,7 @@ Public Class Form1
     ''' Runs on the watcher's Changed event for the drive root. SynchronizingObject is the form, so
     ''' it runs on the UI thread and can update controls directly.
     ''' </summary>
-    Private Sub watcher_Created(sender As Object, e As System.IO.FileSystemEventArgs) _
+    Private Sub watcher_Changed(sender As Object, e As System.IO.FileSystemEventArgs) _
     Handles watcher.Changed
 
         'Add a Time/Filename into the Label4 message function whenever a file or folder 
@@ -1335,7 +1335,7 @@ Public Class Form1
         watcher.InternalBufferSize = watcher.InternalBufferSize * 2
     End Sub
 
-    Private Sub onTopCheckBox_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles onTopCheckBox.Click
+    Private Sub onTopCheckBox_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles onTopCheckBox.Click
         If onTopCheckBox.Checked = True Then
             Me.TopMost = True
             My.Settings.alwaysOnTop = True
@@ -1382,7 +1382,7 @@ Public Class Form1
         WinCommand(browser, "NOTHING", "\system32\taskkill.exe")
     End Sub
 
-    Private Sub RadioButton1_CheckedChanged(sender As Object, e As System.EventArgs) _
+    Private Sub RadioButton1_Click(sender As Object, e As System.EventArgs) _
     Handles RadioButton1.Click, RadioButton2.Click, RadioButton3.Click
         Dim myRadio As RadioButton = CType(sender, RadioButton)
         If myRadio.Checked Then
@@ -1730,7 +1730,7 @@ Public Class Form1
 
 #Region "ContextMenuStrip1 coding"
 
-    Private Sub CheckBox3_CheckedChanged(sender As Object, e As System.EventArgs) Handles CheckBox3.Click
+    Private Sub CheckBox3_Click(sender As Object, e As System.EventArgs) Handles CheckBox3.Click
 
         'Change the filter settings when system files clicked.
         '-----------------------------------------------------
@@ -1771,7 +1771,7 @@ Public Class Form1
                 myVolume = drive.VolumeLabel
                 myDrive = drive.RootDirectory.ToString
                 ' backupDrive ends up holding the last ready removable drive.
-                ' ComboBox1_SelectionChangeCommitted falls back to it when nothing is selected.
+                ' ComboBox1_SelectedIndexChanged falls back to it when nothing is selected.
                 backupDrive = myDrive                           'Remember in case of later disconnect.
                 ' FindString is a prefix match on "X:\", so each drive letter is listed once.
                 If ComboBox1.FindString(myDrive) = -1 Then      'Add the drive letters to the combobox
