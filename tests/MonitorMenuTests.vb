@@ -4,7 +4,7 @@ Public Class MonitorMenuTests
     Public Sub Remove_without_drives_says_there_are_none()
         Dim form As FileExplorer.Form1 = StartMonitor()
         form.Label1.Text = ""
-        form.ToolStripMenuItem12.PerformClick()
+        form.RemoveToolStripMenuItem.PerformClick()
         Assert.Equal("No removable drives detected", form.Label1.Text)
         form.Close()
     End Sub

@@ -46,8 +46,8 @@ Partial Class Form1
         Me.WriteProtect = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator3 = New System.Windows.Forms.ToolStripSeparator()
         Me.EndTaskMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripMenuItem13 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripMenuItem12 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ExploreDriveToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.RemoveToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator2 = New System.Windows.Forms.ToolStripSeparator()
         Me.DeleteToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.UnHideToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -287,7 +287,7 @@ Partial Class Form1
         '
         'FileToolStripMenuItem
         '
-        Me.FileToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.RefreshToolStripMenuItem, Me.WriteProtect, Me.ToolStripSeparator3, Me.EndTaskMenuItem, Me.ToolStripMenuItem13, Me.ToolStripMenuItem12, Me.ToolStripSeparator2, Me.DeleteToolStripMenuItem, Me.UnHideToolStripMenuItem, Me.EditToolStripMenuItem, Me.ToolStripSeparator1, Me.ExitToolStripMenuItem})
+        Me.FileToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.RefreshToolStripMenuItem, Me.WriteProtect, Me.ToolStripSeparator3, Me.EndTaskMenuItem, Me.ExploreDriveToolStripMenuItem, Me.RemoveToolStripMenuItem, Me.ToolStripSeparator2, Me.DeleteToolStripMenuItem, Me.UnHideToolStripMenuItem, Me.EditToolStripMenuItem, Me.ToolStripSeparator1, Me.ExitToolStripMenuItem})
         Me.FileToolStripMenuItem.Name = "FileToolStripMenuItem"
         Me.FileToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Alt Or System.Windows.Forms.Keys.F), System.Windows.Forms.Keys)
         Me.FileToolStripMenuItem.Size = New System.Drawing.Size(35, 20)
@@ -322,21 +322,21 @@ Partial Class Form1
         Me.EndTaskMenuItem.Size = New System.Drawing.Size(226, 22)
         Me.EndTaskMenuItem.Text = "End &Process"
         '
-        'ToolStripMenuItem13
+        'ExploreDriveToolStripMenuItem
         '
-        Me.ToolStripMenuItem13.Name = "ToolStripMenuItem13"
-        Me.ToolStripMenuItem13.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.O), System.Windows.Forms.Keys)
-        Me.ToolStripMenuItem13.Size = New System.Drawing.Size(226, 22)
-        Me.ToolStripMenuItem13.Text = "Expl&ore Drive"
+        Me.ExploreDriveToolStripMenuItem.Name = "ExploreDriveToolStripMenuItem"
+        Me.ExploreDriveToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.O), System.Windows.Forms.Keys)
+        Me.ExploreDriveToolStripMenuItem.Size = New System.Drawing.Size(226, 22)
+        Me.ExploreDriveToolStripMenuItem.Text = "Expl&ore Drive"
         '
-        'ToolStripMenuItem12
+        'RemoveToolStripMenuItem
         '
-        Me.ToolStripMenuItem12.Image = My.Resources.Resources.Remove
-        Me.ToolStripMenuItem12.Name = "ToolStripMenuItem12"
-        Me.ToolStripMenuItem12.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.R), System.Windows.Forms.Keys)
-        Me.ToolStripMenuItem12.Size = New System.Drawing.Size(226, 22)
-        Me.ToolStripMenuItem12.Text = "&Remove"
-        Me.ToolStripMenuItem12.ToolTipText = "Remove inactive" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "USB devices."
+        Me.RemoveToolStripMenuItem.Image = My.Resources.Resources.Remove
+        Me.RemoveToolStripMenuItem.Name = "RemoveToolStripMenuItem"
+        Me.RemoveToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.R), System.Windows.Forms.Keys)
+        Me.RemoveToolStripMenuItem.Size = New System.Drawing.Size(226, 22)
+        Me.RemoveToolStripMenuItem.Text = "&Remove"
+        Me.RemoveToolStripMenuItem.ToolTipText = "Remove inactive" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "USB devices."
         '
         'ToolStripSeparator2
         '
@@ -610,11 +610,11 @@ Partial Class Form1
     Friend WithEvents RadioButton1 As System.Windows.Forms.RadioButton
     Friend WithEvents CheckBox3 As System.Windows.Forms.CheckBox
     Friend WithEvents ToolStripMenuItem11 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem12 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RemoveToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents RadioButton3 As System.Windows.Forms.RadioButton
     Friend WithEvents EndTaskMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents ToolStripMenuItem13 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExploreDriveToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents ExplorerBox As System.Windows.Forms.CheckBox
     Friend WithEvents WriteProtect As System.Windows.Forms.ToolStripMenuItem

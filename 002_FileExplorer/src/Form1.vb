@@ -389,7 +389,7 @@ Public Class Form1
             CheckBox1.Enabled = False
             WriteProtect.Enabled = False
         Else
-            ToolStripMenuItem12.Enabled = False          'Disable Remove from FileMenu.
+            RemoveToolStripMenuItem.Enabled = False          'Disable Remove from FileMenu.
             If Me.Text.Equals("Hidden Files Monitor (U3)") Then
                 CheckBox1.Enabled = False
                 CheckBox1.Checked = False
@@ -957,7 +957,7 @@ Public Class Form1
                 & backupDrive & """"
             End If
 
-            ToolStripMenuItem13.ToolTipText = "Show regular files on drive " & rootDir
+            ExploreDriveToolStripMenuItem.ToolTipText = "Show regular files on drive " & rootDir
 
             If System.IO.Directory.Exists(rootDir) = False Then
                 Label1.Text = ""
@@ -1100,7 +1100,7 @@ Public Class Form1
             ' Label1 starts with "Click" only after Remove, so Refresh restarts the timer and
             ' re-enables Remove.
             Timer1.Enabled = True
-            ToolStripMenuItem12.Enabled = True                  'Allow Remove only if no USB device.
+            RemoveToolStripMenuItem.Enabled = True                  'Allow Remove only if no USB device.
         End If
         Label4.Text = ""
         Label1.Text = ""
@@ -1160,8 +1160,8 @@ Public Class Form1
 
 #End Region
 
-    Private Sub ToolStripMenuItem12_Click(ByVal sender As System.Object, _
-    ByVal e As System.EventArgs) Handles ToolStripMenuItem12.Click
+    Private Sub RemoveToolStripMenuItem_Click(ByVal sender As System.Object, _
+    ByVal e As System.EventArgs) Handles RemoveToolStripMenuItem.Click
         If ComboBox1.Items.Count = 0 Or ComboBox1.Text = "" Then
             Label1.Text = "No removable drives detected"
             Exit Sub
@@ -1169,7 +1169,7 @@ Public Class Form1
         Else
             Label4.Text = ""
             ListBox1.Items.Clear()
-            ToolStripMenuItem12.Enabled = False             'Disable Remove from FileMenu.
+            RemoveToolStripMenuItem.Enabled = False             'Disable Remove from FileMenu.
             Timer1.Enabled = False                          'Disable auto-Refresh.
             watcher.EnableRaisingEvents = False
 
@@ -1789,9 +1789,9 @@ Public Class Form1
             ' Assigning SelectedIndex raises SelectedIndexChanged when the index changes, and that
             ' handler rescans the selected drive.
             ComboBox1.SelectedIndex = savedIndex                    'Preserve current drive selection.
-            ToolStripMenuItem13.Enabled = True                      'Allow for Explore Drive.
+            ExploreDriveToolStripMenuItem.Enabled = True                      'Allow for Explore Drive.
         Else
-            ToolStripMenuItem13.Enabled = False                      'Disable Explore Drive
+            ExploreDriveToolStripMenuItem.Enabled = False                      'Disable Explore Drive
         End If
 
         '=======================================================================
@@ -2178,7 +2178,7 @@ Public Class Form1
             ' ToString of a ToolStripMenuItem returns its Text, so this finds the "Files (Total):"
             ' item.
             If item.ToString = "Files (Total):" Then
-                AddHandler item.Click, AddressOf ToolStripMenuItem13_Click
+                AddHandler item.Click, AddressOf ExploreDriveToolStripMenuItem_Click
                 item.ToolTipText = "Click to display drive"
             End If
         Next
@@ -2187,7 +2187,7 @@ Public Class Form1
 
     End Sub
 
-    Private Sub ToolStripMenuItem13_Click(sender As Object, e As System.EventArgs) Handles ToolStripMenuItem13.Click
+    Private Sub ExploreDriveToolStripMenuItem_Click(sender As Object, e As System.EventArgs) Handles ExploreDriveToolStripMenuItem.Click
 
         'This is the code to list the regular files on the USB device.
         '------------------------------------------------------------
@@ -2202,7 +2202,7 @@ Public Class Form1
         Else
             Label4.ForeColor = System.Drawing.Color.Blue
             Label4.Text = "No USB drive selected."
-            ToolStripMenuItem13.ToolTipText = ""
+            ExploreDriveToolStripMenuItem.ToolTipText = ""
         End If
 
         'Delete the working event for "Files (Total):" item.
@@ -2211,7 +2211,7 @@ Public Class Form1
             ' The click handler is taken off after one use and added again the next time the menu
             ' opens.
             If item.ToString = "Files (Total):" Then
-                RemoveHandler item.Click, AddressOf ToolStripMenuItem13_Click
+                RemoveHandler item.Click, AddressOf ExploreDriveToolStripMenuItem_Click
             End If
         Next
 
