@@ -12,7 +12,7 @@ Public Class RuleTests
         Finally
             Registry.CurrentUser.OpenSubKey(policy, True).DeleteValue("NoDriveTypeAutorun")
         End Try
-        Assert.Equal("Off (21)", GetField(form, "cMenu6"))
+        Assert.Equal("Off (21)", GetField(form, "cMenuAutorun"))
         Assert.Equal("On", Run(form, "CheckAutorun", 128 + 8))
         form.Close()
     End Sub

@@ -80,20 +80,20 @@ Public Class Form1
 
 #Region " System Log variables"
 
-    Private cMenu1 As String = String.Empty                                     'Map variables to ToolStripMenuEntries.
-    Private cMenu2 As String = String.Empty                                     '"
-    Private cMenu3 As String = String.Empty                                     '"
-    Private cMenu4 As String = String.Empty                                     '"
-    Private cMenu5 As String = String.Empty                                     '"
-    Private cMenu6 As String = String.Empty                                     '"
-    Private cMenu7 As String = String.Empty                                     '"
-    Private cMenu8 As String = String.Empty                                     '"
-    Private cMenu9 As String = String.Empty                                     '"
-    Private cMenu10 As String = String.Empty                                    '"
-    Private cMenu11 As String = String.Empty                                    '"
-    Private cMenu12 As String = String.Empty                                    '"
-    Private cMenu13 As String = String.Empty                                    '"
-    Private cMenu14 As String = "2.0"                                           '"
+    Private cMenuKey As String = String.Empty                                   'Map variables to ToolStripMenuEntries.
+    Private cMenuUser As String = String.Empty                                  '"
+    Private cMenuInternet As String = String.Empty                              '"
+    Private cMenuAuthority As String = String.Empty                             '"
+    Private cMenuSystem As String = String.Empty                                '"
+    Private cMenuAutorun As String = String.Empty                               '"
+    Private cMenuFiles As String = String.Empty                                 '"
+    Private cMenuHidden As String = String.Empty                                '"
+    Private cMenuNewFile As String = String.Empty                               '"
+    Private cMenuFreeSpace As String = String.Empty                             '"
+    Private cMenuHomeDrive As String = String.Empty                             '"
+    Private cMenuBootTime As String = String.Empty                              '"
+    Private cMenuInstallDate As String = String.Empty                           '"
+    Private cMenuNetVersion As String = "2.0"                                   '"
     Private ReadMe(5) As String
 
 #End Region
@@ -171,12 +171,12 @@ Public Class Form1
                 If entry.Contains("k\v") Then
                     'Select only the first 3 characters from the remainder of the line 
                     '  and use as the number.
-                    cMenu14 = Mid(Replace(entry, windir & "\Microsoft.NET\Framework\v", "", _
+                    cMenuNetVersion = Mid(Replace(entry, windir & "\Microsoft.NET\Framework\v", "", _
                     1, -1, CompareMethod.Binary), 1, 3)
                 End If
             Next
         Catch myError
-            cMenu14 = "2.0"
+            cMenuNetVersion = "2.0"
         End Try
 
         Label4.Text = ""               'Clear any previous error.
@@ -191,7 +191,7 @@ Public Class Form1
         ReadMe(3) = "& Hidden, which may have been changed by anti-virus software, and these will be"
         ReadMe(4) = "restored when Hidden Files Viewer is next restarted."
 
-        'Internet access - also sets cMenu3.
+        'Internet access - also sets cMenuInternet.
         '-------------------------------------------------------------------------------------------
         If My.Computer.Network.IsAvailable = True Then
             contextMenuText = "Online"          'This will work even without active Internet connection.
@@ -220,7 +220,7 @@ Public Class Form1
             contextMenuText = "Offline"
         End If
         Timer1.Enabled = True
-        cMenu3 = contextMenuText
+        cMenuInternet = contextMenuText
         '----------------------------------------------------------------------------
 
         '==============================================================================
@@ -235,7 +235,7 @@ Public Class Form1
             mySelectQuery = New SelectQuery("Win32_OperatingSystem")
             myUSBquery = New ManagementObjectSearcher(mySelectQuery)
             For Each objItem In myUSBquery.Get
-                ' The Finally below always fills cMenu4 to cMenu13, so on a WMI failure the
+                ' The Finally below always fills the cMenu values, so on a WMI failure the
                 ' "(N/A)" and "N/A" defaults are shown.
                 svcPack = objItem("ServicePackMajorVersion").ToString
                 opName = objItem("Caption").ToString()
@@ -268,21 +268,21 @@ Public Class Form1
         Catch myError
             Label4.Text = "Error 127 - " & myError.Message
         Finally
-            cMenu4 = strAdmin
-            cMenu5 = opName & " SP " & svcPack
-            cMenu6 = accessType
-            cMenu7 = "N/A"
-            cMenu8 = "N/A"
-            cMenu9 = ""
-            cMenu10 = "N/A"
-            cMenu11 = Mid(appPath, 1, 1)
-            cMenu12 = bootTime
-            cMenu13 = instDate
+            cMenuAuthority = strAdmin
+            cMenuSystem = opName & " SP " & svcPack
+            cMenuAutorun = accessType
+            cMenuFiles = "N/A"
+            cMenuHidden = "N/A"
+            cMenuNewFile = ""
+            cMenuFreeSpace = "N/A"
+            cMenuHomeDrive = Mid(appPath, 1, 1)
+            cMenuBootTime = bootTime
+            cMenuInstallDate = instDate
         End Try
 
         myCDKey = GetCDKey()
-        cMenu1 = myCDKey
-        cMenu2 = currentUser
+        cMenuKey = myCDKey
+        cMenuUser = currentUser
 
         '==============================================================================
         'USB drive(s) are determined and collected. Use the first valid one: "X:\"
@@ -355,7 +355,7 @@ Public Class Form1
                             End If
                             Beep()
                         Else
-                            cMenu11 = Mid(appPath, 1, 1) & " ( Hosted by USB device on drive " _
+                            cMenuHomeDrive = Mid(appPath, 1, 1) & " ( Hosted by USB device on drive " _
                             & usbU3 & " )"
                             CheckPath(usbU3)
                         End If
@@ -491,7 +491,7 @@ Public Class Form1
             Catch myError
                 Label4.Text = "Error 236 - Unable to identify USB manufacturer."
             Finally
-                cMenu11 = Mid(appPath, 1, 1) & manufacturer
+                cMenuHomeDrive = Mid(appPath, 1, 1) & manufacturer
             End Try
 
             'Add the Dates menu item if a Start_Dates shortcut is present.
@@ -557,7 +557,7 @@ Public Class Form1
             Try
                 If ListBox1.SelectedItem.ToString.Contains(recentFile) Then
                     Label4.Text = ""                       'Clear message "File added: xxx to drive xxx"
-                    cMenu9 = ""
+                    cMenuNewFile = ""
                 End If
             Catch myError As Exception
             End Try
@@ -566,8 +566,8 @@ Public Class Form1
             ' allFiles covers all entries, so it drops by one for each delete, whether hidden or
             ' not.
             allFiles -= 1
-            cMenu7 = allFiles
-            cMenu8 = ListBox1.Items.Count
+            cMenuFiles = allFiles
+            cMenuHidden = ListBox1.Items.Count
 
             Dim setNoOfFiles As String = ListBox1.Items.Count            'Update system client on drive files.
             ' setNoOfFiles holds the count as text, so a zero count reads "no" in the label.
@@ -623,7 +623,7 @@ Public Class Form1
                     Label4.Text = "Error 323 - File attributes error (Retry UnHide)"
                 Finally
                     watcher.EnableRaisingEvents = True
-                    cMenu8 = ListBox1.Items.Count
+                    cMenuHidden = ListBox1.Items.Count
                     setNoOfFiles = ListBox1.Items.Count
                     If setNoOfFiles = "0" Then                'Update system client on hidden drive files.
                         setNoOfFiles = "no"
@@ -867,8 +867,8 @@ Public Class Form1
 
             'Update the context menu with the file count data.
             '-----------------------------------------------------------------------------
-            cMenu7 = allFiles
-            cMenu8 = ListBox1.Items.Count
+            cMenuFiles = allFiles
+            cMenuHidden = ListBox1.Items.Count
 
             'Start monitoring the drive if it has changed.
             Try
@@ -894,7 +894,7 @@ Public Class Form1
                 My.Computer.FileSystem.GetDriveInfo(driveName)
                 ' Sizes are converted from bytes to whole megabytes. For example, 1,610,612,736
                 ' free bytes show as 1536 MB.
-                cMenu10 = CLng(driveInfo.TotalFreeSpace / System.Math.Pow(1024, 2)) & " MB     " & _
+                cMenuFreeSpace = CLng(driveInfo.TotalFreeSpace / System.Math.Pow(1024, 2)) & " MB     " & _
                 "(Total Size: " & CLng(driveInfo.TotalSize / System.Math.Pow(1024, 2)) & "MB)"
             Catch myError As System.ArgumentException
                 Label4.Text = "Error 488 - invalid path " & driveName
@@ -1116,7 +1116,7 @@ Public Class Form1
             setU3Devices()
             usbU3 = GetUSB(appPath)                      'Need actual drive letter.
             If usbU3.Contains(":") Then
-                cMenu11 = Mid(appPath, 1, 1) & " ( Hosted by USB device on drive " _
+                cMenuHomeDrive = Mid(appPath, 1, 1) & " ( Hosted by USB device on drive " _
                 & usbU3 & " )"
             End If
         End If
@@ -1196,10 +1196,10 @@ Public Class Form1
             ' sees every present drive as newly added.
             addBox = 0
             boxCleared = False
-            cMenu10 = "N/A"
-            cMenu9 = ""
-            cMenu8 = "N/A"
-            cMenu7 = "N/A"
+            cMenuFreeSpace = "N/A"
+            cMenuNewFile = ""
+            cMenuHidden = "N/A"
+            cMenuFiles = "N/A"
         End If
     End Sub
 
@@ -1263,7 +1263,7 @@ Public Class Form1
             ' entries only.
             If (attributeReader And System.IO.FileAttributes.Hidden) <= 0 Then
                 allFiles = System.IO.Directory.GetFileSystemEntries(rootDir).Length    'Count the drive again.
-                cMenu7 = allFiles
+                cMenuFiles = allFiles
             Else
                 recentFile = e.Name       'Change file variable in Label4.
                 ' A change to Autorun.inf while VIRUS.txt is already listed is treated as
@@ -1293,8 +1293,8 @@ Public Class Form1
                     onTopCheckBox.Checked = True                    '"
                     My.Settings.alwaysOnTop = True                  '"
                 End If
-                ' cMenu9 keeps the full name. Only the Label4 copy is cut down.
-                cMenu9 = rootDir & recentFile
+                ' cMenuNewFile keeps the full name. Only the Label4 copy is cut down.
+                cMenuNewFile = rootDir & recentFile
                 Label4.ForeColor = System.Drawing.Color.Red
                 ' Names over 15 characters are cut. "averylongfilename.exe" shows as
                 ' "averylongfilena...".
@@ -1319,7 +1319,7 @@ Public Class Form1
                 End If
                 ' Saved as a full path such as "E:\name" so Timer1_Tick can restore recentFile
                 ' while the same drive stays selected.
-                saveRecentFile = cMenu9
+                saveRecentFile = cMenuNewFile
 
             End If
         End If
@@ -1366,7 +1366,7 @@ Public Class Form1
                 recentFile = saveRecentFile.Substring(3)
             Else
                 saveRecentFile = Nothing
-                cMenu9 = ""
+                cMenuNewFile = ""
             End If
         End If
 
@@ -1854,7 +1854,7 @@ Public Class Form1
                     setU3Devices()
                     usbU3 = GetUSB(appPath)     'The correct drive letter each disk check (30s max).
                     If Not usbU3.Equals("$BLANK$") Then
-                        cMenu11 = Mid(appPath, 1, 1) & " ( Hosted by USB device on drive " _
+                        cMenuHomeDrive = Mid(appPath, 1, 1) & " ( Hosted by USB device on drive " _
                         & usbU3 & " )"
                     End If
                 End If
@@ -2158,8 +2158,9 @@ Public Class Form1
         'Values shown beside each menu text.
         '-----------------------------------------------------------------------------------------------
         Dim myMenuProperty As String() = { _
-            cMenu5, cMenu13, cMenu12, cMenu1, cMenu14, cMenu2, cMenu4, cMenu3, cMenu6, cMenu7, cMenu8, _
-            cMenu9, cMenu10, cMenu11}
+            cMenuSystem, cMenuInstallDate, cMenuBootTime, cMenuKey, cMenuNetVersion, cMenuUser, _
+            cMenuAuthority, cMenuInternet, cMenuAutorun, cMenuFiles, cMenuHidden, cMenuNewFile, _
+            cMenuFreeSpace, cMenuHomeDrive}
         Dim myMenuImage As Image() = {fullImage6, Nothing, Nothing, Nothing, Nothing, fullImage1, Nothing, fullImage2, fullImage3, _
         Nothing, Nothing, fullImage4, Nothing, fullImage5}
 
