@@ -109,7 +109,7 @@ Public Class DriveJobTests
         Dim drive As String = NewFolder("stick") & "/"
         Dim form As FileExplorer.Form1 = StartMonitor()
         form.Text = "Hidden Files Monitor"
-        SetField(form, "appPath", drive)
+        SetField(form, "appDrive", drive)
         Dim lines As String() = {"[autorun]", "open=HFViewer\ShowHidden.exe", "icon=HFViewer\ShowHidden.exe,0", "action=Start Hidden Files viewer"}
         SetField(form, "lines", lines)
         form.CheckBox1.Enabled = True

@@ -51,7 +51,7 @@ Public Class Form1
     ''' <summary>
     ''' The first 3 characters of the program folder, the "X:\" root of the program's drive.
     ''' </summary>
-    Private appPath As String = Mid(My.Application.Info.DirectoryPath, 1, 3)    'Drive letter of this app.
+    Private appDrive As String = Mid(My.Application.Info.DirectoryPath, 1, 3)   'Drive letter of this app.
     Private browser As String = Nothing                                         'Save browser (IE/FF).
     Private browserName As String = Nothing                                     '"  (Long name)
     Private scriptLines(74) As String                                           'Start_HFV script to verify .adm files
@@ -275,7 +275,7 @@ Public Class Form1
             cMenuHidden = "N/A"
             cMenuNewFile = ""
             cMenuFreeSpace = "N/A"
-            cMenuHomeDrive = Mid(appPath, 1, 1)
+            cMenuHomeDrive = Mid(appDrive, 1, 1)
             cMenuBootTime = bootTime
             cMenuInstallDate = instDate
         End Try
@@ -322,7 +322,7 @@ Public Class Form1
         '   from that source.
         '--------------------------------------------------------------------------
         If startLocation = "COMPUTER" Then
-            ' startLocation was set by the CheckDrives call above: "COMPUTER" when appPath is not
+            ' startLocation was set by the CheckDrives call above: "COMPUTER" when appDrive is not
             ' one of the removable drives.
             CheckBox1.Checked = False
             CheckBox1.Enabled = False
@@ -341,11 +341,11 @@ Public Class Form1
                 ' A ready CD-ROM drive labelled "U3" whose root is this program's drive means the
                 ' program is running from a U3 virtual CD.
                 If (drive.DriveType = IO.DriveType.CDRom And drive.IsReady) And rights Then
-                    If drive.VolumeLabel = "U3" And appPath.Equals(drive.RootDirectory.ToString) Then
+                    If drive.VolumeLabel = "U3" And appDrive.Equals(drive.RootDirectory.ToString) Then
                         Me.Text = "Hidden Files Monitor (U3)"
                         usbU3 = "$BLANK$"            'Clear previous value.
                         ' GetUSB needs the usbDict that setU3Devices built just above.
-                        usbU3 = GetUSB(appPath)         'Need actual drive letter.
+                        usbU3 = GetUSB(appDrive)         'Need actual drive letter.
                         If usbU3.Equals("$BLANK$") Then
                             'Possible WMI error (locating USB source).
                             If opName.Contains("2000") Then
@@ -355,7 +355,7 @@ Public Class Form1
                             End If
                             Beep()
                         Else
-                            cMenuHomeDrive = Mid(appPath, 1, 1) & " ( Hosted by USB device on drive " _
+                            cMenuHomeDrive = Mid(appDrive, 1, 1) & " ( Hosted by USB device on drive " _
                             & usbU3 & " )"
                             CheckPath(usbU3)
                         End If
@@ -394,7 +394,7 @@ Public Class Form1
                 CheckBox1.Enabled = False
                 CheckBox1.Checked = False
             Else
-                Dim AutorunDevice As String = appPath & "Autorun.inf"
+                Dim AutorunDevice As String = appDrive & "Autorun.inf"
                 If System.IO.File.Exists(AutorunDevice) Then        'Registry or network
                     CheckBox1.Enabled = True                        '  can disable ('System32').
                     CheckBox1.Checked = True
@@ -480,8 +480,8 @@ Public Class Form1
                     For Each objItem2 In objItem.GetRelated("Win32_DiskPartition")
                         For Each objItem3 In objItem2.GetRelated("Win32_LogicalDisk")
                             ' Win32_LogicalDisk Name is "E:", so "\" is added to compare with
-                            ' appPath "E:\".
-                            If appPath = objItem3("Name") & "\" Then
+                            ' appDrive "E:\".
+                            If appDrive = objItem3("Name") & "\" Then
                                 manufacturer = "  (" & objItem("Caption") & ")"
                             End If
                         Next
@@ -491,12 +491,12 @@ Public Class Form1
             Catch myError
                 Label4.Text = "Error 236 - Unable to identify USB manufacturer."
             Finally
-                cMenuHomeDrive = Mid(appPath, 1, 1) & manufacturer
+                cMenuHomeDrive = Mid(appDrive, 1, 1) & manufacturer
             End Try
 
             'Add the Dates menu item if a Start_Dates shortcut is present.
             '----------------------------------------------------------------------------------
-            CheckPath(appPath)
+            CheckPath(appDrive)
         End If
 
     End Sub
@@ -512,7 +512,7 @@ Public Class Form1
 
         Dim d As String = String.Empty
         If Me.Text.Equals("Hidden Files Monitor (U3)") Then
-            d = appPath & "Calculate\DateCalc.exe"
+            d = appDrive & "Calculate\DateCalc.exe"
         Else
             d = driveRoot & "Start_Dates.lnk"
             useFile = driveRoot & "Start_Dates.lnk"
@@ -977,7 +977,7 @@ Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Rewrites appPath &amp; "Autorun.inf" with lines() and marks it ReadOnly + System (5). It
+    ''' Rewrites appDrive &amp; "Autorun.inf" with lines() and marks it ReadOnly + System (5). It
     ''' runs only when the title is plain "Hidden Files Monitor" and lines() was filled at load.
     ''' Unchecking leaves the file deleted. If an Autorun.inf folder exists, WriteAllLines throws
     ''' and the box is disabled.
@@ -990,9 +990,9 @@ Public Class Form1
         ' AutoRun failure may cause device to hang when removed - stick to basics.
         '============================================================================
 
-        If Me.Text.Equals("Hidden Files Monitor") And System.IO.Directory.Exists(appPath) _
+        If Me.Text.Equals("Hidden Files Monitor") And System.IO.Directory.Exists(appDrive) _
         And Not lines(2) = "" Then
-            Dim driveLetter As String = appPath & "Autorun.inf"    'U3 may be C:\, etc.
+            Dim driveLetter As String = appDrive & "Autorun.inf"    'U3 may be C:\, etc.
             Try
                 DeleteFile(driveLetter)
             Catch myError As UnauthorizedAccessException
@@ -1000,7 +1000,7 @@ Public Class Form1
             End Try
             If CheckBox1.Checked Then
                 Label4.ForeColor = System.Drawing.Color.Blue
-                Label4.Text = "Creating new file ""Autorun.inf"" on drive " & appPath
+                Label4.Text = "Creating new file ""Autorun.inf"" on drive " & appDrive
                 Try
                     System.IO.File.WriteAllLines(driveLetter, lines)                'Write the Autorun lines to file.
                     System.IO.File.SetAttributes(driveLetter, 5)
@@ -1114,9 +1114,9 @@ Public Class Form1
         '-------------------------------------------------------------------------------------
         If Me.Text.Equals("Hidden Files Monitor (U3)") Then
             setU3Devices()
-            usbU3 = GetUSB(appPath)                      'Need actual drive letter.
+            usbU3 = GetUSB(appDrive)                      'Need actual drive letter.
             If usbU3.Contains(":") Then
-                cMenuHomeDrive = Mid(appPath, 1, 1) & " ( Hosted by USB device on drive " _
+                cMenuHomeDrive = Mid(appDrive, 1, 1) & " ( Hosted by USB device on drive " _
                 & usbU3 & " )"
             End If
         End If
@@ -1415,7 +1415,7 @@ Public Class Form1
                 Dim myArgs As String() = Split(myShortcut.Arguments, """", -1, CompareMethod.Binary)
                 datesFile = myArgs(1)         'The path to DateCalc.exe is enclosed by " " in the arguments.
             End If
-            Shell("""" & appPath & datesFile & """", AppWinStyle.NormalFocus)
+            Shell("""" & appDrive & datesFile & """", AppWinStyle.NormalFocus)
         Catch myError As Exception
             Label4.Text = "Error 745 - (Start_Dates) Shortcut argument missing."
         End Try
@@ -1540,7 +1540,7 @@ Public Class Form1
 
         If Me.Text.Equals("Hidden Files Monitor (U3)") Then
             setU3Devices()
-            usbU3 = GetUSB(appPath)
+            usbU3 = GetUSB(appDrive)
             If usbU3.Equals("$BLANK$") Then
                 'Possible WMI error preventing access to resolve location.
                 MessageBox.Show("Possible WMI error: host USB device not detected.", _
@@ -1548,9 +1548,9 @@ Public Class Form1
                 startLocation = "COMPUTER"
             Else
                 If Not System.IO.File.Exists(usbU3 & "Start_HFV.lnk") Then
-                    ' Pointing appPath at the host switches to USB mode, so the block below
+                    ' Pointing appDrive at the host switches to USB mode, so the block below
                     ' creates the shortcuts and script on the host drive.
-                    appPath = usbU3                         'Reset appPath for COMPUTER usage.
+                    appDrive = usbU3                         'Reset appDrive for COMPUTER usage.
                     startLocation = "USB"
                 Else
                     Try
@@ -1568,21 +1568,21 @@ Public Class Form1
             End If
         End If
 
-        If appPath.Equals("$BLANK$") Then
+        If appDrive.Equals("$BLANK$") Then
             startLocation = "COMPUTER"
         End If
 
         Dim myShell As IWshRuntimeLibrary.WshShell = New IWshRuntimeLibrary.WshShellClass()
         If startLocation = "USB" Then
             Try
-                WriteLog(appPath)
-                Dim adminFile As String = appPath & "Start_HFV.adm"
-                If Not System.IO.File.Exists(appPath & "Start_HFV.lnk") Then
+                WriteLog(appDrive)
+                Dim adminFile As String = appDrive & "Start_HFV.adm"
+                If Not System.IO.File.Exists(appDrive & "Start_HFV.lnk") Then
 
                     'Create shortcut for Start_HFV.adm if it does not exist.
                     '-----------------------------------------------------------
                     Dim myShortcut As IWshRuntimeLibrary.WshShortcut = _
-                    myShell.CreateShortcut(appPath & "Start_HFV.lnk")
+                    myShell.CreateShortcut(appDrive & "Start_HFV.lnk")
                     'Values for Start_HFV.lnk.
                     '---------------------------------------------------------
                     myShortcut.TargetPath = "%windir%\System32\wscript.exe"
@@ -1603,12 +1603,12 @@ Public Class Form1
                     ' 7 is ReadOnly + Hidden + System.
                     System.IO.File.SetAttributes(adminFile, 7)
 
-                    If Not System.IO.File.Exists(appPath & "HFV Quick_Check.lnk") Then
+                    If Not System.IO.File.Exists(appDrive & "HFV Quick_Check.lnk") Then
 
                         'Create shortcut for Start_HFV.adm "manual" check if it does not exist.
                         '-----------------------------------------------------------
                         myShortcut = _
-                        myShell.CreateShortcut(appPath & "HFV Quick_Check.lnk")
+                        myShell.CreateShortcut(appDrive & "HFV Quick_Check.lnk")
                         'Values for HFV Quick_Check.lnk.
                         '---------------------------------------------------------
                         myShortcut.TargetPath = "%windir%\System32\wscript.exe"
@@ -1625,7 +1625,7 @@ Public Class Form1
             Catch myError As Exception
             End Try
             Try
-                System.IO.File.SetAttributes(appPath & "Autorun.inf", "6")
+                System.IO.File.SetAttributes(appDrive & "Autorun.inf", "6")
             Catch myError As Exception
             End Try
         End If
@@ -1799,9 +1799,9 @@ Public Class Form1
         '=======================================================================
         If addBox = 999 Then
             ' 999 marks the first call. startLocation is fixed here once: "USB" when this
-            ' program's drive letter (appPath) is in the removable list, otherwise "COMPUTER".
+            ' program's drive letter (appDrive) is in the removable list, otherwise "COMPUTER".
             addBox = ComboBox1.Items.Count
-            If ComboBox1.FindString(appPath) = -1 Then
+            If ComboBox1.FindString(appDrive) = -1 Then
                 startLocation = "COMPUTER"
             Else
                 startLocation = "USB"
@@ -1852,16 +1852,16 @@ Public Class Form1
                     ' WMI is not queried on every tick once it is known.
                     usbDict.Clear()
                     setU3Devices()
-                    usbU3 = GetUSB(appPath)     'The correct drive letter each disk check (30s max).
+                    usbU3 = GetUSB(appDrive)     'The correct drive letter each disk check (30s max).
                     If Not usbU3.Equals("$BLANK$") Then
-                        cMenuHomeDrive = Mid(appPath, 1, 1) & " ( Hosted by USB device on drive " _
+                        cMenuHomeDrive = Mid(appDrive, 1, 1) & " ( Hosted by USB device on drive " _
                         & usbU3 & " )"
                     End If
                 End If
                 If Not usbU3.Equals("$BLANK$") Then
                     'Add the Dates menu item.
                     '----------------------------
-                    If datesAdd = False And System.IO.File.Exists(appPath & "Calculate\DateCalc.exe") Then
+                    If datesAdd = False And System.IO.File.Exists(appDrive & "Calculate\DateCalc.exe") Then
                         CheckPath(usbU3)
                     End If
                 End If
