@@ -44,7 +44,6 @@ Public Class Form1
     ''' </summary>
     Private residentFiles As String = "*"                       '"
     Private allFiles As Integer = 0                             '"
-    Private totalFiles As Integer = 0                           '"  (This is now obsolete.)
 
 #End Region
 
@@ -643,7 +642,6 @@ Public Class Form1
         'User can inspect files containing plain text or suspicious files.
         '-----------------------------------------------------------------------------------
         If ListBox1.SelectedIndex > -1 Then
-            Dim driveName As String = Mid(ComboBox1.SelectedItem, 1, 3)
             If InStr(CStr(ListBox1.SelectedItem), "(Folder)") = 0 Then
                 Dim fileName As String = Replace(CStr(ListBox1.SelectedItem), "*", "")
                 If fileName.Equals("Start_HFV.adm") Or fileName.Equals("Start_Dates.adm") _
@@ -780,12 +778,12 @@ Public Class Form1
                         Else
                             checkLine = 1
                         End If
-                        If Not sa(checkLine).ToString.EndsWith("ShowHidden.exe") Then
+                        If Not sa(checkLine).EndsWith("ShowHidden.exe") Then
 
                             'RENAME AND DISABLE BOGUS FILE!
                             '---------------------------------------------------------------------
                             DeleteFile(driveName & "VIRUS.txt")                 'Bug fix: if infected file
-                            totalFiles -= 1                                     'already exists.
+                                                                                '  already exists.
                             watcher.EnableRaisingEvents = False
                             My.Computer.FileSystem.RenameFile(entry, "VIRUS.txt")
                             ' entry loses its drive path here, so the "entry = VIRUS.txt" test
@@ -832,7 +830,7 @@ Public Class Form1
                                 And residentFiles.Contains("*" & entry & "*") = False Then 'Only add files not
                                 residentFiles &= entry & "*"                    '  reported before.
                             End If
-                            If residentFiles.ToString.Contains("*" & entry & "*") = False Then
+                            If residentFiles.Contains("*" & entry & "*") = False Then
                                 ' Names missing from the baseline get a trailing "*" to mark them
                                 ' as new. For example, "c.txt" becomes "c.txt*". Delete, Unhide,
                                 ' Edit and WriteLog strip the "*" again.
@@ -1183,7 +1181,7 @@ Public Class Form1
             For i As Integer = (ComboBox1.Items.Count - 1) To 0 Step -1
                 currentDrive = ComboBox1.Items(i)
                 ' usbU3 is "$BLANK$" unless a U3 host is known, so usually every drive is removed.
-                If Not currentDrive.ToString.StartsWith(usbU3) Then
+                If Not currentDrive.StartsWith(usbU3) Then
                     ComboBox1.Items.RemoveAt(i)
                 End If
             Next
@@ -1767,7 +1765,7 @@ Public Class Form1
             System.IO.DriveInfo.GetDrives()                 'Query the disks.
         Dim rights As System.IO.FileAccess = System.IO.FileAccess.ReadWrite     'Essential for write protect check.
         For Each drive In drives
-            If (drive.DriveType.ToString = "Removable" And drive.IsReady) And rights Then
+            If (drive.DriveType = IO.DriveType.Removable And drive.IsReady) And rights Then
                 myVolume = drive.VolumeLabel
                 myDrive = drive.RootDirectory.ToString
                 ' backupDrive ends up holding the last ready removable drive.
@@ -1897,7 +1895,6 @@ Public Class Form1
         '--------------------------------------------------------------
         usbDict.Clear()
         Dim myStringArray() As String = New String(0) {""}
-        Dim myKey As String = Nothing
         Dim arrayIndex As Integer = 0
         Try
             Dim objSearcher As System.Management.ManagementObjectSearcher = _
@@ -1957,7 +1954,6 @@ Public Class Form1
                     dPiece = Replace(linePiece(0), "\", "\\", 1, -1, CompareMethod.Binary) 'Disk DeviceID
                     cPiece = Replace(linePiece(2), "\", "\\", 1, -1, CompareMethod.Binary) 'CD-ROM DeviceID
                 End If
-                Dim usbid As String = linePiece(1)                              'Caption.
                 Dim objSearcher1 As System.Management.ManagementObjectSearcher = _
             New System.Management.ManagementObjectSearcher _
             ("SELECT * From Win32_DiskDrive WHERE  PNPDeviceID = '" & dPiece & "'")
@@ -2038,7 +2034,7 @@ Public Class Form1
                     ' so 61 goes back into binaryKey and 16 carries to the next, lower byte.
                     r = (r * 256) Xor binaryKey(k)
                     binaryKey(k) = CByte(Int(r / 24))
-                    r = CInt(r Mod 24)
+                    r = r Mod 24
                 Next
                 ' Characters are prepended, so the last remainder found ends up first in the
                 ' string.
