@@ -2133,15 +2133,6 @@ Public Class Form1
 
         ContextMenuStrip1.Items.Clear()
 
-        'Define as objects so they each refer to a single component when proceeding through the loop.
-        '------------------------------------------------------------------------------------------------
-        Dim fullImage1 As Image = My.Resources.user
-        Dim fullImage2 As Image = My.Resources.internet
-        Dim fullImage3 As Image = My.Resources.autoruns_1
-        Dim fullImage4 As Image = My.Resources.flag_red
-        Dim fullImage5 As Image = My.Resources.home
-        Dim fullImage6 As Image = My.Resources.Microsoft
-
         Dim myMenuItem As ToolStripMenuItem
         ' myMenuText, myMenuProperty and myMenuImage are matched by index, so all three need 14
         ' entries in the same order for the loop below.
@@ -2157,8 +2148,9 @@ Public Class Form1
             cMenuSystem, cMenuInstallDate, cMenuBootTime, cMenuKey, cMenuNetVersion, cMenuUser, _
             cMenuAuthority, cMenuInternet, cMenuAutorun, cMenuFiles, cMenuHidden, cMenuNewFile, _
             cMenuFreeSpace, cMenuHomeDrive}
-        Dim myMenuImage As Image() = {fullImage6, Nothing, Nothing, Nothing, Nothing, fullImage1, Nothing, fullImage2, fullImage3, _
-        Nothing, Nothing, fullImage4, Nothing, fullImage5}
+        Dim myMenuImage As Image() = {My.Resources.Microsoft, Nothing, Nothing, Nothing, Nothing, _
+        My.Resources.user, Nothing, My.Resources.internet, My.Resources.autoruns_1, Nothing, Nothing, _
+        My.Resources.flag_red, Nothing, My.Resources.home}
 
         ' The items are rebuilt on every opening, so values changed since the last opening are
         ' shown. The handler added below goes onto a new item each time.
