@@ -140,9 +140,9 @@ Public Class Form1
         Dim currentUser As String = Replace(My.User.Name, My.Computer.Name & "\", "")   '" 
         Dim accessType As String = ""                                                   '"
 
-        '===== USB device query (U3 or Manufacturer) ==============================================
-        Dim mySelectQuery As SelectQuery                    'Used by Query() to locate Removable 
-        Dim myUSBquery As ManagementObjectSearcher          '  devices.
+        '===== Operating system query (Win32_OperatingSystem) =====================================
+        Dim mySelectQuery As SelectQuery                    'Used to read the operating system
+        Dim myOSquery As ManagementObjectSearcher           '  details.
 
         '===== Local & attached drive properties ==============================================
         Dim drives As System.IO.DriveInfo()
@@ -150,8 +150,8 @@ Public Class Form1
 
         '===== WMI name fetch for USB device ======================================================
         Dim objSearcher As ManagementObjectSearcher
-        Dim objItem2 As ManagementObject
-        Dim objItem3 As ManagementObject
+        Dim objPartition As ManagementObject
+        Dim objLogicalDisk As ManagementObject
 
         '===== Default Error Display ===============================================================
         Dim myError As Exception
@@ -232,8 +232,8 @@ Public Class Form1
 
         Try
             mySelectQuery = New SelectQuery("Win32_OperatingSystem")
-            myUSBquery = New ManagementObjectSearcher(mySelectQuery)
-            For Each objItem In myUSBquery.Get
+            myOSquery = New ManagementObjectSearcher(mySelectQuery)
+            For Each objItem In myOSquery.Get
                 ' The Finally below always fills the cMenu values, so on a WMI failure the
                 ' "(N/A)" and "N/A" defaults are shown.
                 svcPack = objItem("ServicePackMajorVersion").ToString
@@ -476,11 +476,11 @@ Public Class Form1
                 objSearcher = New ManagementObjectSearcher("SELECT * From Win32_DiskDrive " & _
                 "WHERE InterfaceType = 'USB'")
                 For Each objItem In objSearcher.Get 'Collection contains USBStor devices.
-                    For Each objItem2 In objItem.GetRelated("Win32_DiskPartition")
-                        For Each objItem3 In objItem2.GetRelated("Win32_LogicalDisk")
+                    For Each objPartition In objItem.GetRelated("Win32_DiskPartition")
+                        For Each objLogicalDisk In objPartition.GetRelated("Win32_LogicalDisk")
                             ' Win32_LogicalDisk Name is "E:", so "\" is added to compare with
                             ' appDrive "E:\".
-                            If appDrive = objItem3("Name") & "\" Then
+                            If appDrive = objLogicalDisk("Name") & "\" Then
                                 manufacturer = "  (" & objItem("Caption") & ")"
                             End If
                         Next
@@ -1954,27 +1954,27 @@ Public Class Form1
                     dPiece = Replace(linePiece(0), "\", "\\", 1, -1, CompareMethod.Binary) 'Disk DeviceID
                     cPiece = Replace(linePiece(2), "\", "\\", 1, -1, CompareMethod.Binary) 'CD-ROM DeviceID
                 End If
-                Dim objSearcher1 As System.Management.ManagementObjectSearcher = _
+                Dim diskSearcher As System.Management.ManagementObjectSearcher = _
             New System.Management.ManagementObjectSearcher _
             ("SELECT * From Win32_DiskDrive WHERE  PNPDeviceID = '" & dPiece & "'")
-                For Each objItem1 As System.Management.ManagementObject In objSearcher1.Get 'Collection contains USBStor devices from DiskDrive
-                    For Each objItem2 As System.Management.ManagementObject In _
-                    objItem1.GetRelated("Win32_DiskPartition")
-                        For Each objItem3 As System.Management.ManagementObject In _
-                        objItem2.GetRelated("Win32_LogicalDisk")
+                For Each objDisk As System.Management.ManagementObject In diskSearcher.Get 'Collection contains USBStor devices from DiskDrive
+                    For Each objPartition As System.Management.ManagementObject In _
+                    objDisk.GetRelated("Win32_DiskPartition")
+                        For Each objLogicalDisk As System.Management.ManagementObject In _
+                        objPartition.GetRelated("Win32_LogicalDisk")
                             ' Name is a bare letter such as "E:". The trailing "\" is added when
                             ' it is stored below.
-                            usbDirectory = objItem3("Name")
+                            usbDirectory = objLogicalDisk("Name")
                         Next
                     Next
                 Next
 
-                Dim objSearcher2 As System.Management.ManagementObjectSearcher = _
+                Dim cdSearcher As System.Management.ManagementObjectSearcher = _
                 New System.Management.ManagementObjectSearcher _
                 ("SELECT DeviceID,Drive From Win32_CDRomDrive WHERE  DeviceID = '" & cPiece & "'")
-                For Each objItem4 As System.Management.ManagementObject _
-                In objSearcher2.Get
-                    myU3Drive = objItem4("Drive")       'myU3Drive used here now.
+                For Each objCDRom As System.Management.ManagementObject _
+                In cdSearcher.Get
+                    myU3Drive = objCDRom("Drive")       'myU3Drive used here now.
                 Next
                 ' Only the first pairing found for a CD-ROM drive letter is kept.
                 If Not usbDict.ContainsKey(myU3Drive & "\") Then
