@@ -509,14 +509,14 @@ Public Class Form1
         'Add Start_Dates menu item if present and not already there.
         '-----------------------------------------------------------------------------
 
-        Dim d As String = String.Empty
+        Dim datesPath As String = String.Empty
         If Me.Text.Equals("Hidden Files Monitor (U3)") Then
-            d = appDrive & "Calculate\DateCalc.exe"
+            datesPath = appDrive & "Calculate\DateCalc.exe"
         Else
-            d = driveRoot & "Start_Dates.lnk"
+            datesPath = driveRoot & "Start_Dates.lnk"
             useFile = driveRoot & "Start_Dates.lnk"
         End If
-        If System.IO.File.Exists(d) = True AndAlso datesAdd = False Then
+        If System.IO.File.Exists(datesPath) = True AndAlso datesAdd = False Then
             Me.MenuStrip1.Items.Add("&Dates", Nothing, AddressOf Me.Dates_Click)
             datesAdd = True
         End If
@@ -766,19 +766,19 @@ Public Class Form1
 
                         'Define a temporary array to read in data. 
                         '------------------------------------------------------------------------
-                        Dim sa() As String = System.IO.File.ReadAllLines(driveName & "Autorun.inf")
+                        Dim autorunLines() As String = System.IO.File.ReadAllLines(driveName & "Autorun.inf")
 
                         'Check whether any file other than one containing the following line (#2)
                         '   can be used as an Autorun file. The line may be altered by re-running
                         '   EXE's (rogue) or an .adm file.
                         'Test with & without [autorun]
                         '-----------------------------------------------------------------------
-                        If sa.Length = 1 Then
+                        If autorunLines.Length = 1 Then
                             checkLine = 0
                         Else
                             checkLine = 1
                         End If
-                        If Not sa(checkLine).EndsWith("ShowHidden.exe") Then
+                        If Not autorunLines(checkLine).EndsWith("ShowHidden.exe") Then
 
                             'RENAME AND DISABLE BOGUS FILE!
                             '---------------------------------------------------------------------
@@ -1216,14 +1216,13 @@ Public Class Form1
     ''' gives "Off (21)". Any result without REMOVABLE, including one that cannot be formatted as
     ''' flag names, gives "On".
     ''' </summary>
-    Private Function CheckAutorun(ByVal value As Integer)
+    Private Function CheckAutorun(ByVal value As Integer) As String
 
         'AutoRun access can be obtained by de-converting the value in the registry.
         '--------------------------------------------------------------------------
-        CheckAutorun = Nothing
         value -= 128
-        Dim myType As String = [Enum].Format(GetType(Drives), value, "g")
-        If myType.Contains("REMOVABLE") Then
+        Dim driveTypes As String = [Enum].Format(GetType(Drives), value, "g")
+        If driveTypes.Contains("REMOVABLE") Then
             CheckAutorun = "Off (" & value & ")"
         Else
             CheckAutorun = "On"
