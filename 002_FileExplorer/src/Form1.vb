@@ -1558,8 +1558,8 @@ Public Class Form1
                     End Try
                 End If
                 Try
-                    ' The string "6" converts to Hidden + System.
-                    System.IO.File.SetAttributes(usbU3 & "Autorun.inf", "6")
+                    ' 6 is Hidden + System.
+                    System.IO.File.SetAttributes(usbU3 & "Autorun.inf", 6)
                 Catch myError As Exception
                 End Try
             End If
@@ -1622,7 +1622,7 @@ Public Class Form1
             Catch myError As Exception
             End Try
             Try
-                System.IO.File.SetAttributes(appDrive & "Autorun.inf", "6")
+                System.IO.File.SetAttributes(appDrive & "Autorun.inf", 6)
             Catch myError As Exception
             End Try
         End If
