@@ -782,8 +782,7 @@ Public Class Form1
 
                             'RENAME AND DISABLE BOGUS FILE!
                             '---------------------------------------------------------------------
-                            DeleteFile(driveName & "VIRUS.txt")                 'Bug fix: if infected file
-                                                                                '  already exists.
+                            DeleteFile(driveName & "VIRUS.txt")                 'Bug fix: if infected file already exists.
                             watcher.EnableRaisingEvents = False
                             My.Computer.FileSystem.RenameFile(entry, "VIRUS.txt")
                             ' entry loses its drive path here, so the "entry = VIRUS.txt" test
